@@ -41,19 +41,11 @@ Public Class Form1Tests
         Return f.Controls.OfType(Of TextBox)().Where(Function(b) b.Name Like "#_#_#_#").ToList()
     End Function
 
-    ''' <summary>A valid grid, indexed as the form does: box column, box row, column in the box, row in the box.</summary>
-    Private Shared Function Grid() As Long(,,,)
+    ''' <summary>A valid grid, or with blank every cell -1, indexed as the form does: box column, box row, column in the box, row in the box.</summary>
+    Private Shared Function Grid(Optional blank As Boolean = False) As Long(,,,)
         Dim g(2, 2, 2, 2) As Long
         For sc = 0 To 2 : For sr = 0 To 2 : For cc = 0 To 2 : For cr = 0 To 2
-                        g(sc, sr, cc, cr) = (3 * cr + sr + 3 * sc + cc) Mod 9
-                    Next : Next : Next : Next
-        Return g
-    End Function
-
-    Private Shared Function Blank() As Long(,,,)
-        Dim g(2, 2, 2, 2) As Long
-        For sc = 0 To 2 : For sr = 0 To 2 : For cc = 0 To 2 : For cr = 0 To 2
-                        g(sc, sr, cc, cr) = -1
+                        g(sc, sr, cc, cr) = If(blank, -1, (3 * cr + sr + 3 * sc + cc) Mod 9)
                     Next : Next : Next : Next
         Return g
     End Function
@@ -177,9 +169,9 @@ Public Class Form1Tests
         For k = 0 To 8
             Put(l(0, k \ 3, 1, k Mod 3), k, (k + 1) Mod 9)
         Next
-        Assert.False(f.NUM_ONLY_IN_ONE_COL(l, 0, Blank()))
+        Assert.False(f.NUM_ONLY_IN_ONE_COL(l, 0, Grid(True)))
         Put(l(0, 0, 1, 0), 1)
-        Assert.True(f.NUM_ONLY_IN_ONE_COL(l, 0, Blank()))
+        Assert.True(f.NUM_ONLY_IN_ONE_COL(l, 0, Grid(True)))
         Assert.Equal("0", Digits(l(0, 2, 1, 2)))
         Assert.Equal("1 2", Digits(l(0, 0, 1, 1)))
     End Sub
@@ -224,9 +216,9 @@ Public Class Form1Tests
         Put(l(0, 0, 0, 1), 5, 8) ' same third index, other boxes
         Put(l(0, 2, 0, 0), 3, 5)
         Put(l(0, 0, 1, 1), 4, 5) ' neither
-        Assert.True(f.REMOVE_SINGLES(l, 0, Blank()))
+        Assert.True(f.REMOVE_SINGLES(l, 0, Grid(True)))
         Assert.Equal({"5", "6", "8", "3", "4 5"}, {l(0, 1, 0, 2), l(0, 1, 1, 2), l(0, 0, 0, 1), l(0, 2, 0, 0), l(0, 0, 1, 1)}.Select(AddressOf Digits))
-        Assert.False(f.REMOVE_SINGLES(l, 0, Blank()))
+        Assert.False(f.REMOVE_SINGLES(l, 0, Grid(True)))
     End Sub
 
     <Fact>
@@ -237,18 +229,18 @@ Public Class Form1Tests
         ' A pair on the nine-cell line of third index 2 strikes both from the rest of that line.
         Put(l(0, 0, 2, 0), 3, 8) : Put(l(0, 2, 2, 1), 3, 8)
         Put(l(0, 0, 2, 2), 3, 4) : Put(l(0, 1, 2, 0), 1, 6, 8) : Put(l(0, 2, 2, 2), 0, 3, 8) : Put(l(0, 1, 1, 0), 3, 5, 8)
-        Assert.True(f.INSPECT_FOR_PAIRS(l, 0, Blank()))
+        Assert.True(f.INSPECT_FOR_PAIRS(l, 0, Grid(True)))
         Assert.Equal({"7", "4", "1 6", "0", "3 5 8", "3 8", "2 5"}, {l(0, 1, 1, 1), l(0, 0, 2, 2), l(0, 1, 2, 0), l(0, 2, 2, 2), l(0, 1, 1, 0), l(0, 2, 2, 1), l(0, 1, 2, 1)}.Select(AddressOf Digits))
         ' Three cells with one pair on a nine-cell line: False, and nothing is struck.
         l = Lists()
         Put(l(0, 0, 0, 0), 1, 4) : Put(l(0, 1, 0, 1), 1, 4) : Put(l(0, 2, 0, 2), 1, 4) : Put(l(0, 1, 0, 0), 1, 4, 6)
-        Assert.False(f.INSPECT_FOR_PAIRS(l, 0, Blank()))
+        Assert.False(f.INSPECT_FOR_PAIRS(l, 0, Grid(True)))
         Assert.Equal("1 4 6", Digits(l(0, 1, 0, 0)))
     End Sub
 
     <Fact>
     Public Sub PlaceSinglesOutMovesOnlyThisColumnsSingles()
-        Dim l = Lists(), g = Blank()
+        Dim l = Lists(), g = Grid(True)
         Put(l(1, 1, 2, 0), 6) : Put(l(1, 2, 0, 1), 3, 4) : Put(l(0, 0, 0, 0), 5)
         f.PLACE_SINGLES_OUT(l, g, 1)
         Assert.Equal({6L, -1L, -1L}, {g(1, 1, 2, 0), g(1, 2, 0, 1), g(0, 0, 0, 0)})
