@@ -73,8 +73,9 @@ Public Class Form1Tests
     Public Sub StartShowsTheCellsWithTheirRowAndColumnBoxes()
         f.Show()
         Dim boxes = f.Controls.OfType(Of TextBox)().ToList()
-        Assert.Equal(81, Cells().Count)
-        For Each c In Cells()
+        Dim all = Cells()
+        Assert.Equal(81, all.Count)
+        For Each c In all
             If c.Name(4) = "2"c Then Assert.Single(boxes, Function(b) b.BackColor = Color.Red AndAlso b.Width = 15 AndAlso b.Left = c.Right AndAlso b.Top = c.Top)
             If c.Name(6) = "2"c Then Assert.Single(boxes, Function(b) b.BackColor = Color.Blue AndAlso b.Left = c.Left AndAlso b.Top = c.Bottom - 5)
         Next
@@ -115,7 +116,8 @@ Public Class Form1Tests
         f.Show()
         Dim grids As New List(Of Long(,,,))
         Dim yellow = True
-        CType(f.Controls("CheckBox1"), CheckBox).Checked = True
+        Dim watch = CType(f.Controls("CheckBox1"), CheckBox)
+        watch.Checked = True
         Dim t = AnswerBoxes(Sub()
                                 Dim g(2, 2, 2, 2) As Long
                                 For Each c In Cells()
@@ -124,7 +126,7 @@ Public Class Form1Tests
                                 Next
                                 grids.Add(g)
                                 ' Stop watching once a fully placed grid has been seen.
-                                If g.Cast(Of Long)().Min() >= 0 Then CType(f.Controls("CheckBox1"), CheckBox).Checked = False
+                                If g.Cast(Of Long)().Min() >= 0 Then watch.Checked = False
                             End Sub)
         f.Menu.MenuItems(0).MenuItems(0).PerformClick()
         t.Stop()
