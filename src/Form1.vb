@@ -730,7 +730,7 @@ Partial Public Class Form1
                 ZZ = I1
                 For ZZIIOO = 0 To 2
 
-                    If ZZIIOO <> mG_2 Then
+                    If (ZZ <> I1 Or ZZIIOO <> mG_2) And (ZZ <> I4 Or ZZIIOO <> I5) Then
 
                         ' Every list is filled with Add(x, x), so key and value are the same
                         ' digit, and Contains and IndexOfValue find the same entry.
@@ -752,7 +752,7 @@ Partial Public Class Form1
 
                 ZZ = I4
                 For ZZIIOO = 0 To 2
-                    If ZZIIOO <> I5 Then
+                    If (ZZ <> I1 Or ZZIIOO <> mG_2) And (ZZ <> I4 Or ZZIIOO <> I5) Then
                         If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Contains(I2) Then
                             tmp_1 = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).IndexOfValue(I2)
                             mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).RemoveAt(tmp_1)

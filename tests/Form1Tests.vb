@@ -233,6 +233,11 @@ Public Class Form1Tests
         Put(l(0, 0, 2, 2), 3, 4) : Put(l(0, 1, 2, 0), 1, 6, 8) : Put(l(0, 2, 2, 2), 0, 3, 8) : Put(l(0, 1, 1, 0), 3, 5, 8)
         Assert.True(f.INSPECT_FOR_PAIRS(l, 0, Grid(True)))
         Assert.Equal({"7", "4", "1 6", "0", "3 5 8", "3 8", "2 5"}, {l(0, 1, 1, 1), l(0, 0, 2, 2), l(0, 1, 2, 0), l(0, 2, 2, 2), l(0, 1, 1, 0), l(0, 2, 2, 1), l(0, 1, 2, 1)}.Select(AddressOf Digits))
+        ' Both pair cells in one box of the nine-cell line keep their pair.
+        l = Lists()
+        Put(l(0, 1, 0, 0), 2, 6) : Put(l(0, 1, 0, 2), 2, 6) : Put(l(0, 1, 0, 1), 2, 6, 7) : Put(l(0, 0, 0, 1), 2, 3)
+        Assert.True(f.INSPECT_FOR_PAIRS(l, 0, Grid(True)))
+        Assert.Equal({"2 6", "2 6", "7", "3"}, {l(0, 1, 0, 0), l(0, 1, 0, 2), l(0, 1, 0, 1), l(0, 0, 0, 1)}.Select(AddressOf Digits))
         ' Three cells with one pair on a nine-cell line: False, and nothing is struck.
         l = Lists()
         Put(l(0, 0, 0, 0), 1, 4) : Put(l(0, 1, 0, 1), 1, 4) : Put(l(0, 2, 0, 2), 1, 4) : Put(l(0, 1, 0, 0), 1, 4, 6)
