@@ -300,12 +300,14 @@ Partial Public Class Form1
         'SODUKO GENERATION SECTION.
         Dim TestCount As Long
         Dim LoopCount As Int64 = 0
+        MenuItem9.Enabled = False
         Do
             tmp_1_Found = False
             Me.Text = LoopCount & " , Failed = " & MissCount & ", Really Failed = " & FileCount & ", TC = " & TestCount & ", BC = " & BuildCount
-            ' DoEvents lets the form repaint and handle input while the run is in progress,
-            ' including another click on this menu item.
+            ' DoEvents lets the form repaint and handle input while the run is in progress. This
+            ' menu item stays disabled until the run ends, and closing the form ends the run.
             System.Windows.Forms.Application.DoEvents()
+            If IsDisposed Then Exit Sub
             '****************************************************************************************************
             '    1.) OK SECTION OFF.
             '****************************************************************************************************
@@ -421,6 +423,7 @@ Partial Public Class Form1
                     '      ############################################################
                     Me.Text = LoopCount & " , Failed = " & MissCount & ", Really Failed = " & FileCount & ", TC = " & TestCount & ", BC = " & BuildCount
                     System.Windows.Forms.Application.DoEvents()
+                    If IsDisposed Then FileClose(CT) : Exit Sub
 
 
                     'REM ############################################################
@@ -461,6 +464,7 @@ Partial Public Class Form1
             End If
             LoopCount = LoopCount + 1
         Loop While LoopCount <= 1000
+        MenuItem9.Enabled = True
     End Sub
     ''' <summary>
     ''' MyBoxes uses the same index order as the grid, so the third index is the column within a box
@@ -481,6 +485,7 @@ Partial Public Class Form1
             Next
         Next
         System.Windows.Forms.Application.DoEvents()
+        If IsDisposed Then Exit Sub
         MsgBox("Well?")
     End Sub
     ''' <summary>

@@ -90,10 +90,18 @@ Public Class Form1Tests
     <Fact>
     Public Sub Type9RunsTheBatchAndKeepsEachFailedColumnsLog()
         f.Show()
-        Dim t = AnswerBoxes()
-        f.Menu.MenuItems(0).MenuItems(0).PerformClick()
+        Dim type9 = f.Menu.MenuItems(0).MenuItems(0)
+        ' The menu item is disabled while the run goes, so a click cannot start a second run.
+        Dim enabledSeen As New List(Of Boolean)
+        Dim t = AnswerBoxes(), watcher As New Timer With {.Interval = 10}
+        AddHandler watcher.Tick, Sub() enabledSeen.Add(type9.Enabled)
+        watcher.Start()
+        type9.PerformClick()
+        watcher.Stop()
         t.Stop()
         Assert.Empty(Shown)
+        Assert.Equal({False}, enabledSeen.Distinct())
+        Assert.True(type9.Enabled)
         Dim m = Regex.Match(f.Text, "^1000 , Failed = (\d+), Really Failed = 0, TC = 3003, BC = (\d+)$")
         Assert.True(m.Success, f.Text)
         Dim failed = CInt(m.Groups(1).Value)
@@ -109,6 +117,18 @@ Public Class Form1Tests
         Dim box = "(((\d|\[[\d ]*\])\t){3}\r\n){3}\r\n"
         Assert.Matches("^START\r\n(((?<e>\[\d \d \d\]\t)\k<e>\k<e>\r\n){3}\r\n){3}\r\nCHOSE \d From \d, \d, \d\r\n(" & box & "){3}\r\nAFTER\r\n", log)
         Assert.Matches("\r\nAFTER\r\n(" & box & "){3}\r\n$", log)
+        ' Closing the form mid-run ends the run: the title keeps the count it had at the close.
+        Dim atClose As String = Nothing
+        Dim closer As New Timer With {.Interval = 50}
+        AddHandler closer.Tick, Sub()
+                                    closer.Stop()
+                                    atClose = f.Text
+                                    f.Close()
+                                End Sub
+        closer.Start()
+        type9.PerformClick()
+        Assert.True(f.IsDisposed)
+        Assert.Equal(atClose, f.Text)
     End Sub
 
     <Fact>
