@@ -24,7 +24,7 @@ Partial Public Class Form1
         ReDim RAND_DRAW_THREE_True(5, 2)
         SEED_MY_THREE()
 
-        Dim I1, I2, Q1, Q2, Q3 As Int64
+        Dim I1, I2, Q2, Q3 As Int64
         Dim MyLeft, MyLeft2, MyTop, MyTop2 As Single
         MyUB = 2
 
@@ -34,9 +34,7 @@ Partial Public Class Form1
         ReDim MY_COL_BOXES(MyUB, MyUB, MyUB)
 
         Dim BN As TextBox = New TextBox
-        Dim RC_BN As TextBox = New TextBox
         BN.Width = 50
-        RC_BN.Width = 25
 
         For I1 = 0 To MyUB
             ' Blocks are (MyUB + 2) = 4 cell widths apart, which leaves room for the row boxes.
@@ -44,7 +42,6 @@ Partial Public Class Form1
             MyLeft = 50 + (MyUB + 2) * BN.Width * I1
             For I2 = 0 To MyUB
                 MyTop = 50 + (MyUB + 2) * BN.Height * I2
-                Q1 = 3 * I1 + I2
 
                 For Q2 = 0 To MyUB
                     MyLeft2 = MyLeft + 50 * Q2
@@ -131,7 +128,6 @@ Partial Public Class Form1
         Dim Rand_1(5) As Long
         Dim tmp_5(8) As Long
         Dim I1, I2 As Int64
-        Dim tmp_STR As String
         Dim LST_HLD As New ArrayList
         ReDim inMat(2, 8)
         ' The six counts always add up to 9, one per digit: 3 * r + 3 * (3 - r). For r = 1 they
@@ -196,7 +192,7 @@ Partial Public Class Form1
     ''' so cells start at index 1 and the file needs at least 82 lines.
     ''' </summary>
     Public Sub LOAD_SODB4()
-        Dim I1, I2, I3, I4, I5 As Int64
+        Dim I2, I3, I4, I5 As Int64
         Dim MyFile As String = "c:\sod.b4"
         Dim CT As Int32 = FreeFile()
         FileOpen(CT, MyFile, OpenMode.Binary)
@@ -279,19 +275,16 @@ Partial Public Class Form1
         Dim Show_Working As Boolean = True
         Dim I1, I2, I3, tmp_1, pick_1 As Long
         Dim This_CELL, SQ_COL, SQ_ROW, CL_ROW, CL_COL, ZZXX As Long
-        Dim mask_1() As Long
         Dim CT As Integer
         Dim ZeroCountString As String
         Dim OneCountString As String
         Dim TwoCountString As String
-        Dim Pick_became_single As Boolean
         Dim MissCount As Int64
         Dim FileCount As Int64
         Dim BuildCount As Int64
 
         Dim tmp_1_Found As Boolean
-        Dim SINGLES_FILE, tmp_String2 As String
-        Dim SortedList_Digits As New SortedList
+        Dim SINGLES_FILE As String
 
         Dim ZeroOneAry(,) As Long
         Dim MY_SODB4(,,,) As SortedList 'HOLDS THE FIRST STEP.
@@ -604,7 +597,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub OUT_THIS(ByRef mInLists(,,,) As SortedList, ByRef mOutMat(,,,) As Long, ByVal SQ_COL As Long, ByVal mMess As String, ByVal mF As Integer)
         Dim mString, mString2 As String
-        Dim I1, I2 As Int64
+        Dim I2 As Int64
         Dim mTmp As Long
         mString = mMess & vbCrLf
         FilePut(mF, mString)
@@ -642,7 +635,6 @@ Partial Public Class Form1
         Dim FND As New SortedList
         Dim HIT_LIST As New SortedList
         Dim FND2 As New SortedList
-        Dim A1, A2, A3, A4, A5 As Long
         Dim MyArr() As String
         For ZZ = 0 To 2
             For ZZXX = 0 To 2
@@ -812,7 +804,7 @@ Partial Public Class Form1
     End Sub
     Public Function NUM_ONLY_IN_ONE_COL(ByRef mInLists(,,,) As SortedList, ByVal SQ_COL As Long, ByRef mOutMat(,,,) As Long) As Boolean
         Dim Show_Work As Boolean = True
-        Dim I1, I2, I3, CL_COL, I4, I5 As Int64
+        Dim I1, CL_COL, I5 As Int64
         Dim SQ_ROW, CL_ROW As Int64
         Dim mHere_Are_Nums() As Int64
         Dim FOUND_SOMETHING As Boolean
@@ -851,8 +843,7 @@ Partial Public Class Form1
         Return FOUND_SOMETHING
     End Function
     Public Function REMOVE_SINGLES(ByRef mInLists(,,,) As SortedList, ByVal SQ_COL As Long, ByRef mOutMat(,,,) As Long) As Boolean
-        Dim I1, mHolding, tmp_1 As Long
-        Dim I2, I3, I4 As Int64
+        Dim mHolding, tmp_1 As Long
         Dim SQ_ROW, CL_COL, CL_ROW, CL_ROW2, SQ_ROW2, CL_COL2 As Int64
         Dim DID_REMOVE As Boolean
         For SQ_ROW = 0 To 2
