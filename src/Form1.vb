@@ -272,7 +272,6 @@ Partial Public Class Form1
     End Sub
 
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
-        Dim Show_Working As Boolean = True
         Dim I1, I2, I3, tmp_1, pick_1 As Long
         Dim This_CELL, SQ_COL, SQ_ROW, CL_ROW, CL_COL, ZZXX As Long
         Dim CT As Integer
@@ -351,18 +350,17 @@ Partial Public Class Form1
             For SQ_COL = 0 To 2
                 ' Counts column passes, three per attempt.
                 TestCount = TestCount + 1
-                ' Show_Working is True, so this deletes any previous log and each column starts a
-                ' fresh c:\sod9.xls.
-                If System.IO.File.Exists("c:\sod9.xls") = Show_Working Then
+                ' Deletes any previous log, so each column starts a fresh c:\sod9.xls.
+                If System.IO.File.Exists("c:\sod9.xls") Then
                     System.IO.File.Delete("c:\sod9.xls")
                 End If
                 CT = FreeFile()
                 FileOpen(CT, "c:\sod9.xls", OpenMode.Binary)
                 OUT_THIS(MY_SODB4, MyOutMat, SQ_COL, "START", CT)
                 Dim here_I_go_again As Boolean = True
-                ' Show_Working is always True, and here_I_go_again only becomes False after this
-                ' loop, so the loop ends only through Exit Do.
-                Do While here_I_go_again = Show_Working
+                ' here_I_go_again only becomes False after this loop, so the loop ends only
+                ' through Exit Do.
+                Do While here_I_go_again
                     OneCountString = "" : TwoCountString = ""
                     For SQ_ROW = 0 To 2
                         For CL_COL = 0 To 2
@@ -420,7 +418,7 @@ Partial Public Class Form1
 
 
                     'REM ############################################################
-                    Do While REMOVE_SINGLES(MY_SODB4, SQ_COL, MyOutMat) = Show_Working Or INSPECT_FOR_PAIRS(MY_SODB4, SQ_COL, MyOutMat) = Show_Working
+                    Do While REMOVE_SINGLES(MY_SODB4, SQ_COL, MyOutMat) Or INSPECT_FOR_PAIRS(MY_SODB4, SQ_COL, MyOutMat)
                     Loop
                     ' Moves every single-candidate list into MyOutMat and clears it, so that cell
                     ' drops out of the count scan on the next pass.
@@ -433,8 +431,8 @@ Partial Public Class Form1
                     MissCount = MissCount + 1
                     tmp_1_Found = True
                     here_I_go_again = False
-                    If System.IO.File.Exists("c:\sod9.xls") = Show_Working Then 'FULL
-                        If System.IO.File.Exists("c:\FAIL_" & Format(MissCount, "0000") & ".xls") = Show_Working Then
+                    If System.IO.File.Exists("c:\sod9.xls") Then 'FULL
+                        If System.IO.File.Exists("c:\FAIL_" & Format(MissCount, "0000") & ".xls") Then
                             System.IO.File.Delete("c:\FAIL_" & Format(MissCount, "0000") & ".xls")
                         End If
                         ' Keeps the failed log under FAIL_ plus the miss count in four digits, for
@@ -449,10 +447,10 @@ Partial Public Class Form1
                 FileCount = FileCount + 1
             End If
             ' BuildCount goes up for every attempt in which at least one column failed.
-            If tmp_1_Found = Show_Working Then BuildCount = BuildCount + 1
+            If tmp_1_Found Then BuildCount = BuildCount + 1
             ' Runs after every attempt, passed or failed, while the box is ticked. SHOW_ME_SODUKO
             ' waits on a message box each time.
-            If CheckBox1.Checked = Show_Working Then
+            If CheckBox1.Checked Then
                 SHOW_ME_SODUKO(MyOutMat)
             End If
             LoopCount = LoopCount + 1
@@ -803,7 +801,6 @@ Partial Public Class Form1
         Next
     End Sub
     Public Function NUM_ONLY_IN_ONE_COL(ByRef mInLists(,,,) As SortedList, ByVal SQ_COL As Long, ByRef mOutMat(,,,) As Long) As Boolean
-        Dim Show_Work As Boolean = True
         Dim I1, CL_COL, I5 As Int64
         Dim SQ_ROW, CL_ROW As Int64
         Dim mHere_Are_Nums() As Int64
@@ -829,7 +826,7 @@ Partial Public Class Form1
                     For SQ_ROW = 0 To 2
                         For CL_ROW = 0 To 2
                             If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Count > 0 Then
-                                If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I1) = Show_Work Then
+                                If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I1) Then
                                     mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Clear()
                                     mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Add(I1, I1)
                                     FOUND_SOMETHING = True
