@@ -599,17 +599,17 @@ Partial Public Class Form1
         Dim mTmp As Long
         mString = mMess & vbCrLf
         FilePut(mF, mString)
-        Dim ZZIIOO, ZZXX, ZZ As Int64
-        For ZZIIOO = 0 To 2
-            For ZZXX = 0 To 2
+        Dim SQ_ROW, CL_ROW, CL_COL As Int64
+        For SQ_ROW = 0 To 2
+            For CL_ROW = 0 To 2
                 mString = ""
-                For ZZ = 0 To 2
-                    If mOutMat(SQ_COL, ZZIIOO, ZZ, ZZXX) <> -1 Then
-                        mString = mString & mOutMat(SQ_COL, ZZIIOO, ZZ, ZZXX) & vbTab
+                For CL_COL = 0 To 2
+                    If mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW) <> -1 Then
+                        mString = mString & mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW) & vbTab
                     Else
                         mString2 = ""
-                        For I2 = 0 To mInLists(SQ_COL, ZZIIOO, ZZ, ZZXX).Count - 1
-                            mTmp = mInLists(SQ_COL, ZZIIOO, ZZ, ZZXX).GetByIndex(I2)
+                        For I2 = 0 To mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Count - 1
+                            mTmp = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).GetByIndex(I2)
                             mString2 = mString2 & mTmp & " "
                         Next
                         mString2 = "[" & Trim(mString2) & "]"
@@ -625,45 +625,45 @@ Partial Public Class Form1
         FilePut(mF, mString)
     End Sub
     Public Function INSPECT_FOR_PAIRS(ByRef mInLists(,,,) As SortedList, ByVal SQ_COL As Long, ByRef mOutMat(,,,) As Long) As Boolean
-        Dim ZZIIOO, tmp_1, mG_1, mG_2 As Long
+        Dim CL_COL, tmp_1, mG_1, mG_2 As Long
         Dim REMOVED_SOMETHING As Boolean
         Dim I2 As Int64
-        Dim I1, I3, I4, I5, J1, ZZ, ZZXX As Long
+        Dim I1, I3, I4, I5, J1, SQ_ROW, CL_ROW As Long
         Dim MY_STR, MY_STR2 As String
         Dim FND As New SortedList
         Dim HIT_LIST As New SortedList
         Dim FND2 As New SortedList
         Dim MyArr() As String
-        For ZZ = 0 To 2
-            For ZZXX = 0 To 2
+        For SQ_ROW = 0 To 2
+            For CL_ROW = 0 To 2
                 FND.Clear()
-                For ZZIIOO = 0 To 2
+                For CL_COL = 0 To 2
                     ' This works within one box, along the third index at a fixed fourth index.
                     ' When two of the three cells hold the same two candidates, those two digits
                     ' are struck from the third cell. SortedList keeps candidates ascending, so
                     ' the key reads like "2_5" whichever order the digits arrived in.
-                    If mInLists(SQ_COL, ZZ, ZZIIOO, ZZXX).Count = 2 Then
-                        mG_1 = mInLists(SQ_COL, ZZ, ZZIIOO, ZZXX).GetByIndex(0)
-                        mG_2 = mInLists(SQ_COL, ZZ, ZZIIOO, ZZXX).GetByIndex(1)
+                    If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Count = 2 Then
+                        mG_1 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).GetByIndex(0)
+                        mG_2 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).GetByIndex(1)
                         If FND.ContainsValue(mG_1 & "_" & mG_2) = False Then
-                            FND.Add(ZZIIOO, mG_1 & "_" & mG_2)
+                            FND.Add(CL_COL, mG_1 & "_" & mG_2)
                         Else
                             I2 = FND.IndexOfValue(mG_1 & "_" & mG_2)
                             tmp_1 = FND.GetKey(I2)
                             ' Gives the index of the third cell on this line, the one that is
-                            ' neither tmp_1 nor ZZIIOO. The polynomial maps 0, 1, 2 to 0, 2, 1,
-                            ' which is -tmp_1 mod 3, so the result is (-tmp_1 - ZZIIOO) mod 3. For
-                            ' tmp_1 = 0 and ZZIIOO = 1 it gives 2; for 1 and 2 it gives 0. The
+                            ' neither tmp_1 nor CL_COL. The polynomial maps 0, 1, 2 to 0, 2, 1,
+                            ' which is -tmp_1 mod 3, so the result is (-tmp_1 - CL_COL) mod 3. For
+                            ' tmp_1 = 0 and CL_COL = 1 it gives 2; for 1 and 2 it gives 0. The
                             ' arithmetic runs in Double but stays on whole numbers.
-                            tmp_1 = ((-3 * tmp_1 ^ 2 + 7 * tmp_1) / 2 - ZZIIOO + 3) Mod 3
-                            If mInLists(SQ_COL, ZZ, tmp_1, ZZXX).ContainsValue(mG_2) Then
-                                I2 = mInLists(SQ_COL, ZZ, tmp_1, ZZXX).IndexOfValue(mG_2)
-                                mInLists(SQ_COL, ZZ, tmp_1, ZZXX).RemoveAt(I2)
+                            tmp_1 = ((-3 * tmp_1 ^ 2 + 7 * tmp_1) / 2 - CL_COL + 3) Mod 3
+                            If mInLists(SQ_COL, SQ_ROW, tmp_1, CL_ROW).ContainsValue(mG_2) Then
+                                I2 = mInLists(SQ_COL, SQ_ROW, tmp_1, CL_ROW).IndexOfValue(mG_2)
+                                mInLists(SQ_COL, SQ_ROW, tmp_1, CL_ROW).RemoveAt(I2)
                                 REMOVED_SOMETHING = True
                             End If
-                            If mInLists(SQ_COL, ZZ, tmp_1, ZZXX).ContainsValue(mG_1) Then
-                                I2 = mInLists(SQ_COL, ZZ, tmp_1, ZZXX).IndexOfValue(mG_1)
-                                mInLists(SQ_COL, ZZ, tmp_1, ZZXX).RemoveAt(I2)
+                            If mInLists(SQ_COL, SQ_ROW, tmp_1, CL_ROW).ContainsValue(mG_1) Then
+                                I2 = mInLists(SQ_COL, SQ_ROW, tmp_1, CL_ROW).IndexOfValue(mG_1)
+                                mInLists(SQ_COL, SQ_ROW, tmp_1, CL_ROW).RemoveAt(I2)
                                 REMOVED_SOMETHING = True
                             End If
                         End If
@@ -675,15 +675,15 @@ Partial Public Class Form1
         '@ ######################################################################################
 
         '@ ######################################################################################
-        For ZZXX = 0 To 2
+        For CL_COL = 0 To 2
             HIT_LIST.Clear()
             FND2.Clear()
-            For ZZ = 0 To 2
-                For ZZIIOO = 0 To 2
+            For SQ_ROW = 0 To 2
+                For CL_ROW = 0 To 2
                     ' This half walks one line of nine cells: a fixed third index across the three
                     ' boxes of the column. This matches the second check in VERIFY_OUTMAT.
-                    If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Count = 2 Then
-                        MY_STR = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).GetByIndex(0) & "_" & mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).GetByIndex(1)
+                    If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Count = 2 Then
+                        MY_STR = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).GetByIndex(0) & "_" & mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).GetByIndex(1)
 
                         If FND2.ContainsValue(MY_STR) Then
 
@@ -692,11 +692,11 @@ Partial Public Class Form1
                             If HIT_LIST.ContainsValue(MY_STR) Then
                                 Return False
                             Else
-                                HIT_LIST.Add(ZZ & "_" & ZZIIOO, MY_STR)
+                                HIT_LIST.Add(SQ_ROW & "_" & CL_ROW, MY_STR)
                             End If
 
                         Else
-                            FND2.Add(ZZ & "_" & ZZIIOO, MY_STR)
+                            FND2.Add(SQ_ROW & "_" & CL_ROW, MY_STR)
                         End If
                     End If
                 Next
@@ -722,21 +722,21 @@ Partial Public Class Form1
                 I4 = CLng(MyArr(0))
                 I5 = CLng(MyArr(1))
 
-                ZZ = I1
-                For ZZIIOO = 0 To 2
+                SQ_ROW = I1
+                For CL_ROW = 0 To 2
 
-                    If (ZZ <> I1 Or ZZIIOO <> mG_2) And (ZZ <> I4 Or ZZIIOO <> I5) Then
+                    If (SQ_ROW <> I1 Or CL_ROW <> mG_2) And (SQ_ROW <> I4 Or CL_ROW <> I5) Then
 
                         ' Every list is filled with Add(x, x), so key and value are the same
                         ' digit, and Contains and IndexOfValue find the same entry.
-                        If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Contains(I2) Then
-                            tmp_1 = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).IndexOfValue(I2)
-                            mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).RemoveAt(tmp_1)
+                        If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I2) Then
+                            tmp_1 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).IndexOfValue(I2)
+                            mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).RemoveAt(tmp_1)
                             REMOVED_SOMETHING = True
                         End If
-                        If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Contains(I3) Then
-                            tmp_1 = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).IndexOfValue(I3)
-                            mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).RemoveAt(tmp_1)
+                        If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I3) Then
+                            tmp_1 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).IndexOfValue(I3)
+                            mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).RemoveAt(tmp_1)
                             REMOVED_SOMETHING = True
                         End If
 
@@ -745,35 +745,35 @@ Partial Public Class Form1
 
                 '###########################################################
 
-                ZZ = I4
-                For ZZIIOO = 0 To 2
-                    If (ZZ <> I1 Or ZZIIOO <> mG_2) And (ZZ <> I4 Or ZZIIOO <> I5) Then
-                        If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Contains(I2) Then
-                            tmp_1 = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).IndexOfValue(I2)
-                            mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).RemoveAt(tmp_1)
+                SQ_ROW = I4
+                For CL_ROW = 0 To 2
+                    If (SQ_ROW <> I1 Or CL_ROW <> mG_2) And (SQ_ROW <> I4 Or CL_ROW <> I5) Then
+                        If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I2) Then
+                            tmp_1 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).IndexOfValue(I2)
+                            mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).RemoveAt(tmp_1)
                             REMOVED_SOMETHING = True
                         End If
-                        If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Contains(I3) Then
-                            tmp_1 = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).IndexOfValue(I3)
-                            mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).RemoveAt(tmp_1)
+                        If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I3) Then
+                            tmp_1 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).IndexOfValue(I3)
+                            mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).RemoveAt(tmp_1)
                             REMOVED_SOMETHING = True
                         End If
                     End If
                 Next
 
                 '###########################################################
-                For ZZ = 0 To 2
+                For SQ_ROW = 0 To 2
                     '@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@@
-                    If (ZZ <> I4) And (ZZ <> I1) Then
-                        For ZZIIOO = 0 To 2
-                            If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Contains(I2) Then
-                                tmp_1 = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).IndexOfValue(I2)
-                                mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).RemoveAt(tmp_1)
+                    If (SQ_ROW <> I4) And (SQ_ROW <> I1) Then
+                        For CL_ROW = 0 To 2
+                            If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I2) Then
+                                tmp_1 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).IndexOfValue(I2)
+                                mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).RemoveAt(tmp_1)
                                 REMOVED_SOMETHING = True
                             End If
-                            If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Contains(I3) Then
-                                tmp_1 = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).IndexOfValue(I3)
-                                mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).RemoveAt(tmp_1)
+                            If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Contains(I3) Then
+                                tmp_1 = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).IndexOfValue(I3)
+                                mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).RemoveAt(tmp_1)
                                 REMOVED_SOMETHING = True
                             End If
                         Next
@@ -785,16 +785,16 @@ Partial Public Class Form1
         Return REMOVED_SOMETHING
     End Function
     Public Sub PLACE_SINGLES_OUT(ByRef mInLists(,,,) As SortedList, ByRef mOutMat(,,,) As Long, ByVal SQ_COL As Long)
-        Dim ZZIIOO, mHolding As Long
-        Dim ZZXX As Long
-        Dim ZZ As Int64
-        For ZZ = 0 To 2
-            For ZZXX = 0 To 2
-                For ZZIIOO = 0 To 2
-                    If mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Count = 1 Then
-                        mHolding = mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).GetByIndex(0)
-                        mInLists(SQ_COL, ZZ, ZZXX, ZZIIOO).Clear()
-                        mOutMat(SQ_COL, ZZ, ZZXX, ZZIIOO) = mHolding
+        Dim CL_ROW, mHolding As Long
+        Dim CL_COL As Long
+        Dim SQ_ROW As Int64
+        For SQ_ROW = 0 To 2
+            For CL_COL = 0 To 2
+                For CL_ROW = 0 To 2
+                    If mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Count = 1 Then
+                        mHolding = mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).GetByIndex(0)
+                        mInLists(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Clear()
+                        mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW) = mHolding
                     End If
                 Next
             Next
