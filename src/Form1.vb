@@ -273,17 +273,17 @@ Partial Public Class Form1
 
     Private Sub MenuItem9_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem9.Click
         Dim I1, I2, I3, tmp_1, pick_1 As Long
-        Dim This_CELL, SQ_COL, SQ_ROW, CL_ROW, CL_COL, ZZXX As Long
+        Dim This_CELL, SQ_COL, SQ_ROW, CL_COL, CL_ROW, This_DIGIT As Long
         Dim CT As Integer
         Dim ZeroCountString As String
         Dim OneCountString As String
         Dim TwoCountString As String
         Dim MissCount As Int64
-        Dim FileCount As Int64
+        Dim ReallyFailedCount As Int64
         Dim BuildCount As Int64
 
-        Dim tmp_1_Found As Boolean
-        Dim SINGLES_FILE As String
+        Dim Column_Failed As Boolean
+        Dim PICK_CELL As String
 
         Dim ZeroOneAry(,) As Long
         Dim MY_SODB4(,,,) As SortedList 'HOLDS THE FIRST STEP.
@@ -294,8 +294,8 @@ Partial Public Class Form1
         Dim LoopCount As Int64 = 0
         MenuItem9.Enabled = False
         Do
-            tmp_1_Found = False
-            Me.Text = LoopCount & " , Failed = " & MissCount & ", Really Failed = " & FileCount & ", TC = " & TestCount & ", BC = " & BuildCount
+            Column_Failed = False
+            Me.Text = LoopCount & " , Failed = " & MissCount & ", Really Failed = " & ReallyFailedCount & ", TC = " & TestCount & ", BC = " & BuildCount
             ' DoEvents lets the form repaint and handle input while the run is in progress. This
             ' menu item stays disabled until the run ends, and closing the form ends the run.
             System.Windows.Forms.Application.DoEvents()
@@ -331,14 +331,14 @@ Partial Public Class Form1
                 ReDim ZeroOneAry(2, 8)
                 FILL_IN_ONE_ROW_TWO(ZeroOneAry)
                 For SQ_COL = 0 To 2
-                    ' ZZXX is the digit and tmp_Digit is the fourth index it may take in this box;
-                    ' the digit goes into all three cells along the third index. Every cell
+                    ' Digit_CL_ROW is the fourth index This_DIGIT may take in this box; the digit
+                    ' goes into all three cells along the third index. Every cell
                     ' therefore starts with exactly three candidates, which the Select Case below
                     ' relies on. A digit also can never meet itself on a row line across the band.
-                    For ZZXX = 0 To 8
-                        Dim tmp_Digit As Long = ZeroOneAry(SQ_COL, ZZXX)
-                        For CL_ROW = 0 To 2
-                            MY_SODB4(SQ_COL, SQ_ROW, CL_ROW, tmp_Digit).Add(ZZXX, ZZXX)
+                    For This_DIGIT = 0 To 8
+                        Dim Digit_CL_ROW As Long = ZeroOneAry(SQ_COL, This_DIGIT)
+                        For CL_COL = 0 To 2
+                            MY_SODB4(SQ_COL, SQ_ROW, CL_COL, Digit_CL_ROW).Add(This_DIGIT, This_DIGIT)
                         Next
                     Next
                 Next
@@ -363,21 +363,21 @@ Partial Public Class Form1
                 Do While here_I_go_again
                     OneCountString = "" : TwoCountString = ""
                     For SQ_ROW = 0 To 2
-                        For CL_COL = 0 To 2
-                            For CL_ROW = 0 To 2
+                        For CL_ROW = 0 To 2
+                            For CL_COL = 0 To 2
                                 ' Cells already copied to MyOutMat have cleared lists and count 0.
                                 ' Only the first cell met in scan order is kept for each count.
                                 ' Cells with three candidates are split first, then cells with
                                 ' two. The string holds the indices in the order MY_SODB4 is
                                 ' indexed at the pick.
-                                Select Case MY_SODB4(SQ_COL, SQ_ROW, CL_ROW, CL_COL).Count
+                                Select Case MY_SODB4(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Count
                                     Case 0
                                     Case 1
-                                        If ZeroCountString = "" Then ZeroCountString = SQ_ROW & "_" & CL_ROW & "_" & CL_COL
+                                        If ZeroCountString = "" Then ZeroCountString = SQ_ROW & "_" & CL_COL & "_" & CL_ROW
                                     Case 2
-                                        If OneCountString = "" Then OneCountString = SQ_ROW & "_" & CL_ROW & "_" & CL_COL
+                                        If OneCountString = "" Then OneCountString = SQ_ROW & "_" & CL_COL & "_" & CL_ROW
                                     Case 3
-                                        If TwoCountString = "" Then TwoCountString = SQ_ROW & "_" & CL_ROW & "_" & CL_COL
+                                        If TwoCountString = "" Then TwoCountString = SQ_ROW & "_" & CL_COL & "_" & CL_ROW
                                     Case Else
                                         MsgBox("Erk?")
                                 End Select
@@ -385,34 +385,34 @@ Partial Public Class Form1
                         Next
                     Next
                     If TwoCountString <> "" Then
-                        SINGLES_FILE = TwoCountString
+                        PICK_CELL = TwoCountString
                     Else
                         If OneCountString <> "" Then
-                            SINGLES_FILE = OneCountString
+                            PICK_CELL = OneCountString
                         Else
                             If ZeroCountString <> "" Then
-                                SINGLES_FILE = ZeroCountString
+                                PICK_CELL = ZeroCountString
                                 MsgBox("WHAA!!!!")
                             Else
                                 Exit Do
                             End If
                         End If
                     End If
-                    RowArr = Split(SINGLES_FILE, "_")
+                    RowArr = Split(PICK_CELL, "_")
                     SQ_ROW = CLng(RowArr(0))
-                    CL_ROW = CLng(RowArr(1))
-                    CL_COL = CLng(RowArr(2))
+                    CL_COL = CLng(RowArr(1))
+                    CL_ROW = CLng(RowArr(2))
                     ' Picks one of the cell's candidates at random and collapses the list to it.
                     ' The elimination loop below then spreads the consequences.
-                    tmp_1 = MyRand.Next(0, MY_SODB4(SQ_COL, SQ_ROW, CL_ROW, CL_COL).Count)
-                    pick_1 = MY_SODB4(SQ_COL, SQ_ROW, CL_ROW, CL_COL).GetByIndex(tmp_1)
-                    MY_SODB4(SQ_COL, SQ_ROW, CL_ROW, CL_COL).Clear()
-                    MY_SODB4(SQ_COL, SQ_ROW, CL_ROW, CL_COL).Add(pick_1, pick_1)
+                    tmp_1 = MyRand.Next(0, MY_SODB4(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Count)
+                    pick_1 = MY_SODB4(SQ_COL, SQ_ROW, CL_COL, CL_ROW).GetByIndex(tmp_1)
+                    MY_SODB4(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Clear()
+                    MY_SODB4(SQ_COL, SQ_ROW, CL_COL, CL_ROW).Add(pick_1, pick_1)
 
                     'REM ############################################################
-                    OUT_THIS(MY_SODB4, MyOutMat, SQ_COL, "CHOSE " & pick_1 & " From " & SQ_ROW & ", " & CL_ROW & ", " & CL_COL, CT)
+                    OUT_THIS(MY_SODB4, MyOutMat, SQ_COL, "CHOSE " & pick_1 & " From " & SQ_ROW & ", " & CL_COL & ", " & CL_ROW, CT)
                     '      ############################################################
-                    Me.Text = LoopCount & " , Failed = " & MissCount & ", Really Failed = " & FileCount & ", TC = " & TestCount & ", BC = " & BuildCount
+                    Me.Text = LoopCount & " , Failed = " & MissCount & ", Really Failed = " & ReallyFailedCount & ", TC = " & TestCount & ", BC = " & BuildCount
                     System.Windows.Forms.Application.DoEvents()
                     If IsDisposed Then FileClose(CT) : Exit Sub
 
@@ -429,7 +429,7 @@ Partial Public Class Form1
                 '__________________________________________________________________________________________________
                 If VERIFY_OUTMAT(MyOutMat, SQ_COL) = False Then
                     MissCount = MissCount + 1
-                    tmp_1_Found = True
+                    Column_Failed = True
                     here_I_go_again = False
                     If System.IO.File.Exists("c:\sod9.xls") Then 'FULL
                         If System.IO.File.Exists("c:\FAIL_" & Format(MissCount, "0000") & ".xls") Then
@@ -443,11 +443,11 @@ Partial Public Class Form1
             Next
             ' Counts attempts where every column passed its own check but the grid as a whole did
             ' not.
-            If VERIFY_OUTMAT2(MyOutMat) = False And tmp_1_Found = False Then
-                FileCount = FileCount + 1
+            If VERIFY_OUTMAT2(MyOutMat) = False And Column_Failed = False Then
+                ReallyFailedCount = ReallyFailedCount + 1
             End If
             ' BuildCount goes up for every attempt in which at least one column failed.
-            If tmp_1_Found Then BuildCount = BuildCount + 1
+            If Column_Failed Then BuildCount = BuildCount + 1
             ' Runs after every attempt, passed or failed, while the box is ticked. SHOW_ME_SODUKO
             ' waits on a message box each time.
             If CheckBox1.Checked Then
