@@ -484,38 +484,38 @@ Partial Public Class Form1
     ''' must hold 0..8 exactly once. Any -1 returns False before it could be used as an index.
     ''' </summary>
     Public Function VERIFY_OUTMAT(ByRef mOutMat(,,,) As Long, ByVal SQ_COL As Int64) As Boolean
-        Dim tmp_1, tmp_2, tmp_3, tmp_4, tmp_5 As Int64
-        Dim tmp_6() As Int64
-        For tmp_2 = 0 To 2 'sq_row
-            ReDim tmp_6(8)
-            For tmp_3 = 0 To 2 'cl_col
-                For tmp_4 = 0 To 2 'cl_row
-                    tmp_5 = CLng(mOutMat(SQ_COL, tmp_2, tmp_3, tmp_4))
-                    If tmp_5 = -1 Then
+        Dim Digit, SQ_ROW, CL_COL, CL_ROW, Cell_Digit As Int64
+        Dim Digit_Count() As Int64
+        For SQ_ROW = 0 To 2
+            ReDim Digit_Count(8)
+            For CL_COL = 0 To 2
+                For CL_ROW = 0 To 2
+                    Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                    If Cell_Digit = -1 Then
                         Return False
                     End If
-                    tmp_6(tmp_5) = tmp_6(tmp_5) + 1
+                    Digit_Count(Cell_Digit) = Digit_Count(Cell_Digit) + 1
                 Next
             Next
-            For tmp_1 = 0 To 8
-                If tmp_6(tmp_1) <> 1 Then
+            For Digit = 0 To 8
+                If Digit_Count(Digit) <> 1 Then
                     Return False
                 End If
             Next
         Next
-        For tmp_3 = 0 To 2
-            ReDim tmp_6(8)
-            For tmp_2 = 0 To 2
-                For tmp_4 = 0 To 2
-                    tmp_5 = CLng(mOutMat(SQ_COL, tmp_2, tmp_3, tmp_4))
-                    If tmp_5 = -1 Then
+        For CL_COL = 0 To 2
+            ReDim Digit_Count(8)
+            For SQ_ROW = 0 To 2
+                For CL_ROW = 0 To 2
+                    Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                    If Cell_Digit = -1 Then
                         Return False
                     End If
-                    tmp_6(tmp_5) = tmp_6(tmp_5) + 1
+                    Digit_Count(Cell_Digit) = Digit_Count(Cell_Digit) + 1
                 Next
             Next
-            For tmp_1 = 0 To 8
-                If tmp_6(tmp_1) <> 1 Then
+            For Digit = 0 To 8
+                If Digit_Count(Digit) <> 1 Then
                     Return False
                 End If
             Next
@@ -528,58 +528,58 @@ Partial Public Class Form1
     ''' </summary>
     Public Function VERIFY_OUTMAT2(ByRef mOutMat(,,,) As Long) As Boolean
         '########################CHECK SQ ROW
-        Dim tmp_1, tmp_2, tmp_3, tmp_4, tmp_5 As Int64
-        Dim tmp_6() As Int64
-        For tmp_4 = 0 To 2
-            For tmp_2 = 0 To 2 'sq_row
-                ReDim tmp_6(8)
-                For tmp_3 = 0 To 2 'cl_col
-                    For tmp_1 = 0 To 2 'cl_row
-                        tmp_5 = CLng(mOutMat(tmp_4, tmp_2, tmp_3, tmp_1))
-                        If tmp_5 = -1 Then
+        Dim CL_ROW, SQ_ROW, CL_COL, SQ_COL, Cell_Digit, Digit As Int64
+        Dim Digit_Count() As Int64
+        For SQ_COL = 0 To 2
+            For SQ_ROW = 0 To 2
+                ReDim Digit_Count(8)
+                For CL_COL = 0 To 2
+                    For CL_ROW = 0 To 2
+                        Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                        If Cell_Digit = -1 Then
                             Return False
                         End If
-                        tmp_6(tmp_5) = tmp_6(tmp_5) + 1
+                        Digit_Count(Cell_Digit) = Digit_Count(Cell_Digit) + 1
                     Next
                 Next
-                For tmp_1 = 0 To 8
-                    If tmp_6(tmp_1) <> 1 Then
+                For Digit = 0 To 8
+                    If Digit_Count(Digit) <> 1 Then
                         Return False
                     End If
                 Next
             Next
-            For tmp_3 = 0 To 2
-                ReDim tmp_6(8)
-                For tmp_2 = 0 To 2
-                    For tmp_1 = 0 To 2
-                        tmp_5 = CLng(mOutMat(tmp_4, tmp_2, tmp_3, tmp_1))
-                        If tmp_5 = -1 Then
+            For CL_COL = 0 To 2
+                ReDim Digit_Count(8)
+                For SQ_ROW = 0 To 2
+                    For CL_ROW = 0 To 2
+                        Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                        If Cell_Digit = -1 Then
                             Return False
                         End If
-                        tmp_6(tmp_5) = tmp_6(tmp_5) + 1
+                        Digit_Count(Cell_Digit) = Digit_Count(Cell_Digit) + 1
                     Next
                 Next
-                For tmp_1 = 0 To 8
-                    If tmp_6(tmp_1) <> 1 Then
+                For Digit = 0 To 8
+                    If Digit_Count(Digit) <> 1 Then
                         Return False
                     End If
                 Next
             Next
         Next
-        For tmp_2 = 0 To 2
-            For tmp_1 = 0 To 2 'cl_row
-                ReDim tmp_6(8)
-                For tmp_4 = 0 To 2
-                    For tmp_3 = 0 To 2 'cl_col
-                        tmp_5 = CLng(mOutMat(tmp_4, tmp_2, tmp_3, tmp_1))
-                        If tmp_5 = -1 Then
+        For SQ_ROW = 0 To 2
+            For CL_ROW = 0 To 2
+                ReDim Digit_Count(8)
+                For SQ_COL = 0 To 2
+                    For CL_COL = 0 To 2
+                        Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                        If Cell_Digit = -1 Then
                             Return False
                         End If
-                        tmp_6(tmp_5) = tmp_6(tmp_5) + 1
+                        Digit_Count(Cell_Digit) = Digit_Count(Cell_Digit) + 1
                     Next
                 Next
-                For tmp_5 = 0 To 8
-                    If tmp_6(tmp_5) <> 1 Then
+                For Digit = 0 To 8
+                    If Digit_Count(Digit) <> 1 Then
                         Return False
                     End If
                 Next
