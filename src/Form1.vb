@@ -157,7 +157,7 @@ Partial Public Class Form1
             ' The upper bound of Next is exclusive. The list holds exactly nine entries, so the
             ' nine draws empty it and never ask for an empty range.
             I2 = MyRand.Next(0, LST_HLD.Count)
-            tmp_5(I1) = CInt(LST_HLD(I2).ToString)
+            tmp_5(I1) = LST_HLD(I2)
             LST_HLD.RemoveAt(I2)
         Next
         '-                           #######################################################################
@@ -464,13 +464,12 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub SHOW_ME_SODUKO(ByRef mOutMat(,,,) As Long)
         RE_INIT_BOXES()
-        Dim I1, I2, I3, I4, tmp_1 As Int64
+        Dim I1, I2, I3, I4 As Int64
         For I1 = 0 To 2
             For I2 = 0 To 2
                 For I3 = 0 To 2
                     For I4 = 0 To 2
-                        tmp_1 = mOutMat(I1, I2, I3, I4)
-                        MyBoxes(I1, I2, I3, I4).Text = tmp_1
+                        MyBoxes(I1, I2, I3, I4).Text = mOutMat(I1, I2, I3, I4)
                     Next
                 Next
             Next
@@ -490,7 +489,7 @@ Partial Public Class Form1
             ReDim Digit_Count(8)
             For CL_COL = 0 To 2
                 For CL_ROW = 0 To 2
-                    Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                    Cell_Digit = mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW)
                     If Cell_Digit = -1 Then
                         Return False
                     End If
@@ -507,7 +506,7 @@ Partial Public Class Form1
             ReDim Digit_Count(8)
             For SQ_ROW = 0 To 2
                 For CL_ROW = 0 To 2
-                    Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                    Cell_Digit = mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW)
                     If Cell_Digit = -1 Then
                         Return False
                     End If
@@ -535,7 +534,7 @@ Partial Public Class Form1
                 ReDim Digit_Count(8)
                 For CL_COL = 0 To 2
                     For CL_ROW = 0 To 2
-                        Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                        Cell_Digit = mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW)
                         If Cell_Digit = -1 Then
                             Return False
                         End If
@@ -552,7 +551,7 @@ Partial Public Class Form1
                 ReDim Digit_Count(8)
                 For SQ_ROW = 0 To 2
                     For CL_ROW = 0 To 2
-                        Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                        Cell_Digit = mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW)
                         If Cell_Digit = -1 Then
                             Return False
                         End If
@@ -571,7 +570,7 @@ Partial Public Class Form1
                 ReDim Digit_Count(8)
                 For SQ_COL = 0 To 2
                     For CL_COL = 0 To 2
-                        Cell_Digit = CLng(mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW))
+                        Cell_Digit = mOutMat(SQ_COL, SQ_ROW, CL_COL, CL_ROW)
                         If Cell_Digit = -1 Then
                             Return False
                         End If
