@@ -17,11 +17,11 @@ Partial Public Class Form1
     Private MY_ROW_BOXES(,,) As TextBox
     Private MY_COL_BOXES(,,) As TextBox
     Private MyRand As New System.Random
-    Private RAND_DRAW_THREE_True(,) As Int64
+    Private RAND_DRAW_THREE(,) As Int64
     Private MyUB As Int64
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ReDim RAND_DRAW_THREE_True(5, 2)
+        ReDim RAND_DRAW_THREE(5, 2)
         SEED_MY_THREE()
 
         Dim I1, I2, Q2, Q3 As Int64
@@ -98,30 +98,30 @@ Partial Public Class Form1
     ''' stay as it is.
     ''' </summary>
     Public Sub SEED_MY_THREE()
-        ReDim RAND_DRAW_THREE_True(5, 2)
-        RAND_DRAW_THREE_True(0, 0) = 0
-        RAND_DRAW_THREE_True(0, 1) = 1
-        RAND_DRAW_THREE_True(0, 2) = 2
+        ReDim RAND_DRAW_THREE(5, 2)
+        RAND_DRAW_THREE(0, 0) = 0
+        RAND_DRAW_THREE(0, 1) = 1
+        RAND_DRAW_THREE(0, 2) = 2
 
-        RAND_DRAW_THREE_True(1, 0) = 0
-        RAND_DRAW_THREE_True(1, 1) = 2
-        RAND_DRAW_THREE_True(1, 2) = 1
+        RAND_DRAW_THREE(1, 0) = 0
+        RAND_DRAW_THREE(1, 1) = 2
+        RAND_DRAW_THREE(1, 2) = 1
 
-        RAND_DRAW_THREE_True(2, 0) = 1
-        RAND_DRAW_THREE_True(2, 1) = 0
-        RAND_DRAW_THREE_True(2, 2) = 2
+        RAND_DRAW_THREE(2, 0) = 1
+        RAND_DRAW_THREE(2, 1) = 0
+        RAND_DRAW_THREE(2, 2) = 2
 
-        RAND_DRAW_THREE_True(3, 0) = 1
-        RAND_DRAW_THREE_True(3, 1) = 2
-        RAND_DRAW_THREE_True(3, 2) = 0
+        RAND_DRAW_THREE(3, 0) = 1
+        RAND_DRAW_THREE(3, 1) = 2
+        RAND_DRAW_THREE(3, 2) = 0
 
-        RAND_DRAW_THREE_True(4, 0) = 2
-        RAND_DRAW_THREE_True(4, 1) = 0
-        RAND_DRAW_THREE_True(4, 2) = 1
+        RAND_DRAW_THREE(4, 0) = 2
+        RAND_DRAW_THREE(4, 1) = 0
+        RAND_DRAW_THREE(4, 2) = 1
 
-        RAND_DRAW_THREE_True(5, 0) = 2
-        RAND_DRAW_THREE_True(5, 1) = 1
-        RAND_DRAW_THREE_True(5, 2) = 0
+        RAND_DRAW_THREE(5, 0) = 2
+        RAND_DRAW_THREE(5, 1) = 1
+        RAND_DRAW_THREE(5, 2) = 0
 
     End Sub
     Public Sub FILL_IN_ONE_ROW_TWO(ByRef inMat(,) As Int64)
@@ -131,7 +131,7 @@ Partial Public Class Form1
         Dim LST_HLD As New ArrayList
         ReDim inMat(2, 8)
         ' The six counts always add up to 9, one per digit: 3 * r + 3 * (3 - r). For r = 1 they
-        ' are 1, 2, 2, 1, 1, 2. Rows 0, 3 and 4 of RAND_DRAW_THREE_True are the rotations and rows
+        ' are 1, 2, 2, 1, 1, 2. Rows 0, 3 and 4 of RAND_DRAW_THREE are the rotations and rows
         ' 1, 2 and 5 the swaps, so each position of the drawn permutations gets every cell index
         ' exactly 3 times.
         Rand_1(0) = MyRand.Next(0, 4)
@@ -167,7 +167,7 @@ Partial Public Class Form1
             For I2 = 0 To 2
                 ' Each column of inMat is one permutation of 0..2, so a digit gets a different
                 ' line in each of the three boxes of a band.
-                inMat(I2, I1) = RAND_DRAW_THREE_True(tmp_5(I1), I2)
+                inMat(I2, I1) = RAND_DRAW_THREE(tmp_5(I1), I2)
             Next
         Next
     End Sub
